@@ -135,7 +135,7 @@ Module Sub_Mod
         Dim bmp = New Bitmap(srcSize.X, srcSize.Y)
         Using g = Graphics.FromImage(bmp)
             g.CopyFromScreen(srcPoint, srcPoint, srcSize)
-            bmp.Save(Application.StartupPath & "\temp.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp.Save(Path.Combine(Application.StartupPath, "temp.jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
         End Using
     End Sub
     Public Function FindNode(ByVal tnParent As TreeNode, ByVal strValue As String) As TreeNode
