@@ -110,7 +110,7 @@ Module Sub_Mod
 
     Public Sub Sleep(ByVal Interval As Integer)
         Dim LastTime As DateTime = DateTime.Now
-        Dim IntTime As Long = Interval * 10000
+        Dim IntTime As Long = Interval * 10000L
         While DateTime.Now.Ticks - LastTime.Ticks < IntTime
             Application.DoEvents()
         End While
@@ -132,8 +132,7 @@ Module Sub_Mod
     Public Sub ScreenShot()
         Dim srcPoint As New Point(0, 0)
         Dim srcSize As New Point(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
-        Dim bmp = New Bitmap(srcSize.X, srcSize.Y)
-        Using g = Graphics.FromImage(bmp)
+        Using bmp = New Bitmap(srcSize.X, srcSize.Y), g = Graphics.FromImage(bmp)
             g.CopyFromScreen(srcPoint, srcPoint, srcSize)
             bmp.Save(Path.Combine(Application.StartupPath, "temp.jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
         End Using
@@ -155,7 +154,7 @@ Module Sub_Mod
     Public Function isDirExist(ByVal strPath As String) As Boolean
         Dim array As String() = strPath.Split("\")
         Dim i As Integer
-        strPath = String.Empty
+        strPath = If(strPath.StartsWith("\\"), "\\", String.Empty)
         For i = 0 To array.Length - 1
             If Not array(i) = "" Then
                 strPath = strPath & array(i) & "\"
