@@ -6,7 +6,7 @@ Module Modbus
         Dim L As Byte = 1                         ' 低位元组
         Dim MSB As Byte = &HA0                    ' 常数
         Dim LSB As Byte                        ' LSB记录
-        Dim QQQ As Byte
+        Dim PrevChk As Byte
         Dim i As Integer                     ' 迴圈用
         Dim Len As Integer
         Len = UBound(data) - LBound(data)
@@ -16,13 +16,13 @@ Module Modbus
             Chk = Chk Xor data(s)
             For i = 0 To 7                           ' 作八次
                 LSB = H                          ' LSB记录
-                QQQ = Chk                        ' QQQ记录
+                PrevChk = Chk                    ' 检验码记录
                 H = H \ 2                        ' 高位元组右移一位
                 Chk = Chk \ 2                    ' 检验码右移一位
                 If (LSB And &H1) = &H1 Then
                     Chk = Chk Or &H80           ' 作最左bit设1
                 End If
-                If (QQQ And &H1) = &H1 Then
+                If (PrevChk And &H1) = &H1 Then
                     H = H Xor MSB                 ' 作Xor
                     Chk = Chk Xor L
                 End If
