@@ -7,10 +7,7 @@ Module Module_ini
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
 
 
-    Public Function GetINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String, ByVal FileName As String) As String
-
-
-        Dim intCharCount As Integer
+    Public Function GetINI(ByVal Section As String, ByVal KeyName As String, ByVal lpDefault As String, ByVal FileName As String) As String
 
 
         Dim TemStr As String = ""
@@ -19,7 +16,7 @@ Module Module_ini
         TemStr = LSet(TemStr, 256)
 
 
-        intCharCount = GetPrivateProfileString(Section, AppName, lpDefault, TemStr, Len(TemStr), FileName)
+        GetPrivateProfileString(Section, KeyName, lpDefault, TemStr, Len(TemStr), FileName)
 
 
         Return Left(TemStr, InStr(TemStr, Chr(0)) - 1)
@@ -28,10 +25,10 @@ Module Module_ini
     End Function
 
 
-    Public Function WriteINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String, ByVal FileName As String) As Long
+    Public Function WriteINI(ByVal Section As String, ByVal KeyName As String, ByVal Value As String, ByVal FileName As String) As Long
 
 
-        Return WritePrivateProfileString(Section, AppName, lpDefault, FileName)
+        Return WritePrivateProfileString(Section, KeyName, Value, FileName)
 
 
     End Function
