@@ -19,14 +19,14 @@ Module Sub_Mod
     Public Function FloatToHex(ByVal text As String) As String
         Dim R_Str As String = ""
         Dim tmp(3) As Byte
-        Dim i As Single
-        i = Val(text)
-        tmp = BitConverter.GetBytes(i)
-        For f = 0 To 3
-            If Len(Hex(tmp(f))) = 1 Then
-                R_Str = "0" & Hex(tmp(f)) + R_Str
+        Dim Value As Single
+        Value = Val(text)
+        tmp = BitConverter.GetBytes(Value)
+        For i = 0 To 3
+            If Len(Hex(tmp(i))) = 1 Then
+                R_Str = "0" & Hex(tmp(i)) + R_Str
             Else
-                R_Str = Hex(tmp(f)) + R_Str
+                R_Str = Hex(tmp(i)) + R_Str
             End If
         Next
         Return R_Str
@@ -62,11 +62,11 @@ Module Sub_Mod
     Public Function Str_To_int_A(ByVal s As String) As Integer '字符转成short类型整数
         Dim B(1) As Byte
         Dim Int_value As Integer
-        Dim Zkey As Byte = &H7F
+        Dim MagnitudeMask As Byte = &H7F
         Dim B0 As Byte
         B0 = CByte((Split(s, ",", -1)(0)))
         B(0) = CByte((Split(s, ",", -1)(1)))
-        B(1) = B0 And Zkey
+        B(1) = B0 And MagnitudeMask
         Int_value = BitConverter.ToInt16(B, 0)
         If (B0 And &H80) = &H80 Then
             Int_value = Int_value * -1
@@ -77,11 +77,11 @@ Module Sub_Mod
     Public Function Str_To_int2(ByVal s As String) As Integer '字符转成short类型整数
         Dim B(1) As Byte
         Dim Int_value As Integer
-        Dim Zkey As Byte = &H7F
+        Dim MagnitudeMask As Byte = &H7F
         Dim B0 As Byte
         B0 = CByte("&H" + Microsoft.VisualBasic.Left(s, 2))
         B(0) = CByte("&H" + Microsoft.VisualBasic.Right(s, 2))
-        B(1) = B0 And Zkey
+        B(1) = B0 And MagnitudeMask
         Int_value = BitConverter.ToInt16(B, 0)
         If (B0 And &H80) = &H80 Then
             Int_value = Int_value * -1
