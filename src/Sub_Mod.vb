@@ -110,14 +110,14 @@ Module Sub_Mod
 
     Public Sub Sleep(ByVal Interval As Integer)
         Dim LastTime As DateTime = DateTime.Now
-        Dim IntTime As Long = Interval * 10000L
+        Dim IntTime As Long = Interval * TimeSpan.TicksPerMillisecond
         While DateTime.Now.Ticks - LastTime.Ticks < IntTime
             Application.DoEvents()
         End While
     End Sub
     Public Sub Delay(ByRef Interval As Double)
         Dim LastTime As DateTime = DateTime.Now
-        Dim IntTime As Double = Interval * 10000
+        Dim IntTime As Double = Interval * TimeSpan.TicksPerMillisecond
         While DateTime.Now.Ticks - LastTime.Ticks < IntTime
             Application.DoEvents()
         End While
