@@ -8,12 +8,10 @@ Module Sub_Mod
     Public Function HexToFloat(ByVal text As String) As String
         Dim tmp() As Byte = {0, 0, 0, 0}
         Dim i As Integer
-        Dim Rhex As Single = Nothing
         For i = 1 To Len(text) Step 2
             tmp((7 - i) / 2) = Val("&H" & Mid$(text, i, 2))
         Next
-        Rhex = BitConverter.ToSingle(tmp, 0)
-        Return Rhex
+        Return BitConverter.ToSingle(tmp, 0)
     End Function
     '16进制float转字符
     Public Function FloatToHex(ByVal text As String) As String
@@ -131,10 +129,10 @@ Module Sub_Mod
 
     Public Sub ScreenShot()
         Dim srcPoint As New Point(0, 0)
-        Dim srcSize As New Point(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
-        Using bmp = New Bitmap(srcSize.X, srcSize.Y), g = Graphics.FromImage(bmp)
+        Dim srcSize As Size = Screen.PrimaryScreen.Bounds.Size
+        Using bmp = New Bitmap(srcSize.Width, srcSize.Height), g = Graphics.FromImage(bmp)
             g.CopyFromScreen(srcPoint, srcPoint, srcSize)
-            bmp.Save(Path.Combine(Application.StartupPath, "temp.jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp.Save(Path.Combine(Application.StartupPath, "temp.jpg"), ImageFormat.Jpeg)
         End Using
     End Sub
     Public Function FindNode(ByVal tnParent As TreeNode, ByVal strValue As String) As TreeNode
