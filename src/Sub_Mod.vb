@@ -39,8 +39,8 @@ Module Sub_Mod
     Public Function Str_To_int(ByVal s As String) As Integer '字符转成short类型整数
         Dim B(1) As Byte
         Dim Int_value As Integer
-        B(1) = CByte((Split(s, ",", -1)(0)))
-        B(0) = CByte((Split(s, ",", -1)(1)))
+        B(1) = CByte(Split(s, ",", -1)(0))
+        B(0) = CByte(Split(s, ",", -1)(1))
         Int_value = BitConverter.ToInt16(B, 0)
         Return Int_value
     End Function
@@ -62,13 +62,12 @@ Module Sub_Mod
         Dim Int_value As Integer
         Dim MagnitudeMask As Byte = &H7F
         Dim B0 As Byte
-        B0 = CByte((Split(s, ",", -1)(0)))
-        B(0) = CByte((Split(s, ",", -1)(1)))
+        B0 = CByte(Split(s, ",", -1)(0))
+        B(0) = CByte(Split(s, ",", -1)(1))
         B(1) = B0 And MagnitudeMask
         Int_value = BitConverter.ToInt16(B, 0)
         If (B0 And &H80) = &H80 Then
             Int_value = Int_value * -1
-        Else
         End If
         Return Int_value
     End Function
@@ -83,7 +82,6 @@ Module Sub_Mod
         Int_value = BitConverter.ToInt16(B, 0)
         If (B0 And &H80) = &H80 Then
             Int_value = Int_value * -1
-        Else
         End If
         Return Int_value
     End Function
